@@ -136,7 +136,7 @@ Public Class DataArray
         fname = fname & "LOG.txt"
         ExtractLogValues(fname)
         If LoadLogToo Then
-            If My.Computer.FileSystem.FileExists(fname) Then Process.Start(fname)
+            If My.Computer.FileSystem.FileExists(fname) Then OpenWithDesktop(fname)
         End If
 
         GraphPaperModule.GraphPaper1.ScaleHorizontal_SetToBuffer(m_NumEntries)

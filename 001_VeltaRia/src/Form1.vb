@@ -2,6 +2,8 @@ Imports System.Threading
 
 Partial Public Class Form1
 
+    Dim UpdateGraphPaper As Boolean
+
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.Text = AppTitleAndVersion(False)
         OpenCloseApps.OpenAllThereminicApps()
@@ -319,7 +321,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub LoadSettingsChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-            Handles cmb_LoadType.TextChanged, txt_LoadCurrent.TextChanged, txt_LoadPower.TextChanged, _
+            Handles cmb_LoadType.TextChanged, cmb_LoadType.SelectedIndexChanged, txt_LoadCurrent.TextChanged, txt_LoadPower.TextChanged, _
                     txt_LoadResistor.TextChanged, txt_LoadVoltage.TextChanged, txt_LogRepTime.TextChanged, _
                     txt_MinVoltage.TextChanged
         ' Update All

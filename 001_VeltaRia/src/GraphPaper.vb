@@ -35,6 +35,9 @@ Public Class GraphPaper
 
     ' ============== GRAPH GRID =========================================== GRID ======
 
+    ' Samples holding this value (DataArray.FillWithInvalidData) are not drawn.
+    Private Const NO_DATA As Single = -999
+
     ' Scale limits ( for ScaleMax > ScaleMin )
     Private ScaleMax_max As Single = 100000.0                             ' 100.000
     Private ScaleMin_max As Single = 1000.0                               ' 1000.0

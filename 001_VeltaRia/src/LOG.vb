@@ -147,7 +147,19 @@ Module LOG
     End Sub
 
     Sub OpenLogPath()
-        Process.Start(LogFilesPath)
+        OpenWithDesktop(LogFilesPath)
+    End Sub
+
+    ''' <summary>
+    ''' Hands a file or folder to the desktop's opener. Mono's shell execute does not reach
+    ''' xdg-open, so where the shell fails xdg-open is started directly.
+    ''' </summary>
+    Sub OpenWithDesktop(ByVal path As String)
+        Try
+            Process.Start(path)
+        Catch ex As ComponentModel.Win32Exception
+            Process.Start(New ProcessStartInfo("xdg-open", """" & path & """") With {.UseShellExecute = False})
+        End Try
     End Sub
 
     Function ReadTextFile(ByVal fname As String) As String

@@ -415,7 +415,7 @@ Module Meter
                     PlaySound_EndTest()
                     TestRunning = False
 
-                    Process.Start(LogFileName)
+                    OpenWithDesktop(LogFileName)
 
                     EventsAreEnabled = False
 

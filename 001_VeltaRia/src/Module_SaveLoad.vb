@@ -57,7 +57,7 @@ Module Module_SaveLoad
     ''' always includes the origin.
     ''' </summary>
     Private Sub GetMaxScreenBounds()
-        For Each screen In Screen.AllScreens
+        For Each screen As Windows.Forms.Screen In Windows.Forms.Screen.AllScreens
             SB = Rectangle.Union(SB, screen.WorkingArea)
         Next
     End Sub
@@ -156,6 +156,12 @@ Module Module_SaveLoad
         End If
         Return t
     End Function
+    ''' <summary>
+    ''' An index that is not one of the items leaves the combo as it is.
+    ''' </summary>
+    Private Sub Combo_SetIndex(cmb As ComboBox, index As Integer)
+        If index >= 0 And index < cmb.Items.Count Then cmb.SelectedIndex = index
+    End Sub
     Private Function AssemblyName() As String
         Return Reflection.Assembly.GetExecutingAssembly.GetName.Name
     End Function
