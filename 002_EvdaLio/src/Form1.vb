@@ -33,7 +33,7 @@ Public Class Form1
         LimitDeltaSamples()
         ' Both timers tick on the UI thread only after Load returns, so this still runs before the
         ' first ReadSensors.
-        InitSensors()
+        Detector.InitSensors()
 
     End Sub
 
@@ -65,8 +65,8 @@ Public Class Form1
     Private Sub Timer100mS_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer100mS.Tick
 
         ' Text show
-        TextBox1.Text = "Raw1 = " & RawValue1.ToString("0.0", GCI) & vbCrLf
-        TextBox1.Text &= "Raw2 = " & RawValue2.ToString("0.0", GCI) & vbCrLf
+        TextBox1.Text = "Raw1 = " & Detector.RawValue1.ToString("0.0", GCI) & vbCrLf
+        TextBox1.Text &= "Raw2 = " & Detector.RawValue2.ToString("0.0", GCI) & vbCrLf
         TextBox1.Text &= "Value = " & FinalValueSmoothed.ToString("0.000", GCI)
 
         ' Add sample to graph
@@ -85,7 +85,7 @@ Public Class Form1
     ' === Timer for fast sampling =======================================================================
     Private Sub TimerFast_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerFast.Tick
 
-        ReadSensors()
+        Detector.ReadSensors()
         SP1.SetFrequency(FinalValueSmoothed)
 
     End Sub
@@ -93,7 +93,7 @@ Public Class Form1
     ' === Set AutoZero Delta for zero =================================================================
     Private Sub TextBox1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.DoubleClick
         ' Takes the current smoothed reading as zero, so the next FinalValue starts near 0.
-        ZeroValue = DeltaValue
+        Detector.ZeroValue = DeltaValue
     End Sub
 
     ' === Set focus on mouse enter ======================================================================
