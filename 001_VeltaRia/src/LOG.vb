@@ -158,7 +158,7 @@ Module LOG
         Try
             Process.Start(path)
         Catch ex As ComponentModel.Win32Exception
-            Process.Start(New ProcessStartInfo("xdg-open", """" & path & """") With {.UseShellExecute = False})
+            Process.Start(New ProcessStartInfo("xdg-open", "'" & path & "'") With {.UseShellExecute = False})
         End Try
     End Sub
 

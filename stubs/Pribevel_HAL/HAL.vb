@@ -13,10 +13,10 @@ Module HAL
     Const Kcurrent As Double = 0.0033       ' A per raw unit (Meter, calibration 1)
     Const Kvoltage As Double = 0.0048       ' V per raw unit (the 3.7 V battery type)
     Const FullCurrent As Double = 3.3       ' A at drive 1000
-    Const FullVoltage As Double = 4.15      ' open-circuit voltage when full
+    Const FullVoltage As Double = 4.3       ' open-circuit voltage when full
     Const EmptyDrop As Double = 1.6         ' V that the open-circuit voltage falls over Capacity
     Const Capacity As Double = 55           ' ampere-seconds
-    Const Rint As Double = 0.1              ' internal resistance, ohm
+    Const Rint As Double = 0.4              ' internal resistance, ohm
 
     Sub Main(ByVal args() As String)
         For Each a As String In args
