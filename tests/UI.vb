@@ -37,4 +37,30 @@ Public Module UI
         Return True
     End Function
 
+    ' Raises a control's event as Windows Forms does, through its protected On<Event> method.
+    Public Sub Raise(ByVal c As Control, ByVal what As String, ByVal e As EventArgs)
+        Dim m As Reflection.MethodInfo = Nothing
+        Dim t As Type = c.GetType()
+        Do While m Is Nothing
+            m = t.GetMethod("On" & what, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.DeclaredOnly)
+            t = t.BaseType
+        Loop
+        m.Invoke(c, {e})
+    End Sub
+
+    ' Answers the next message box with the given result, from a timer that ticks in its modal loop.
+    Public Sub AnswerNextMessageBox(ByVal result As DialogResult)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If f.GetType().Name.Contains("MessageBox") Then
+                                       t.Stop()
+                                       f.DialogResult = result
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+    End Sub
+
 End Module

@@ -1,10 +1,4 @@
-Imports System.Reflection
-
 Public Class Form1Tests
-
-    Private Shared Sub RaiseMouse(ByVal c As Control, ByVal what As String, ByVal e As MouseEventArgs)
-        GetType(Control).GetMethod("On" & what, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
-    End Sub
 
     ' Job 21: slot 900 through Form1's timer to Sensor1's resistance and PPM and to the graph.
     <Fact>
@@ -37,10 +31,10 @@ Public Class Form1Tests
                    f.Show()
                    ScaleHorizontal = 1
                    ScaleMax = 1000
-                   RaiseMouse(f.pbox_TimeGraph, "MouseWheel", New MouseEventArgs(MouseButtons.None, 0, 200, 100, 120))
+                   Raise(f.pbox_TimeGraph, "MouseWheel", New MouseEventArgs(MouseButtons.None, 0, 200, 100, 120))
                    Assert.Equal(0.7F, ScaleHorizontal, 3)
-                   RaiseMouse(f.pbox_TimeGraph, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
-                   RaiseMouse(f.pbox_TimeGraph, "MouseMove", New MouseEventArgs(MouseButtons.Left, 0, 10, 30, 0))
+                   Raise(f.pbox_TimeGraph, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+                   Raise(f.pbox_TimeGraph, "MouseMove", New MouseEventArgs(MouseButtons.Left, 0, 10, 30, 0))
                    Assert.Equal(1400, ScaleMax, 1)
                    f.Close()
                End Sub)
