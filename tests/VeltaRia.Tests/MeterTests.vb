@@ -9,6 +9,8 @@ Public Class MeterTests
     Private Shared Function StartForm(Optional ByVal keepIni As Boolean = False) As Form1
         If Not keepIni Then IO.File.Delete(Ini)
         EventsAreEnabled = False
+        GraphPaper1 = New GraphPaper
+        ScaleHorizontal = 1
         Meter.TestRunning = False
         LOG.LogFileName = ""
         Dim f As Form1 = Global.VeltaRia.My.MyProject.Forms.Form1
