@@ -19,9 +19,9 @@ Partial Public Class Form1
         ' setup the GraphPaper1 object
         RedimDataArrayMax(MaxHours * 3600 * 1000 \ RowTimeMS)
         GraphPaper1.PB_TimeGraph = pbox_TimeGraph
-        ' Load_INI ran before the graph had its PictureBox, so the scale that resizing keeps is set here.
-        GraphPaper1.SetHorizontalScale(ScaleHorizontal)
         ResizeControls()
+        ' Load_INI ran before the graph had its PictureBox and its width, so the scale that resizing keeps is set here.
+        GraphPaper1.SetHorizontalScale(ScaleHorizontal)
 
         UpdateSettingsButton()
 

@@ -155,6 +155,7 @@ Module LOG
     ''' xdg-open, so where the shell fails xdg-open is started directly.
     ''' </summary>
     Sub OpenWithDesktop(ByVal path As String)
+        path = path.Replace("\"c, IO.Path.DirectorySeparatorChar)
         Try
             Process.Start(path)
         Catch ex As ComponentModel.Win32Exception

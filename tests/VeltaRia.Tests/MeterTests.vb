@@ -75,12 +75,14 @@ Public Class MeterTests
     Public Sub SettingsPanelOpensAndCloses()
         UI.Run(Sub()
                    Dim f As Form1 = StartForm()
+                   Dim scale As Single = ScaleHorizontal
                    Raise(f.chk_Settings, "MouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                    Assert.True(f.gbox_InputOutput.Visible And f.gbox_BatteryLoad.Visible)
                    Assert.Equal("CLOSE SETTINGS PANEL", f.chk_Settings.Text)
                    Raise(f.chk_Settings, "MouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                    Assert.False(f.gbox_InputOutput.Visible)
                    Assert.Equal("OPEN SETTINGS PANEL", f.chk_Settings.Text)
+                   Assert.Equal(scale, ScaleHorizontal, 3)
                    f.Close()
                End Sub)
     End Sub
@@ -261,6 +263,7 @@ Public Class MeterTests
                        Raise(f.chk_OpenLogFolder, "MouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                        Assert.True(PumpUntil(Function() IO.File.Exists(record), 5000))
                        Assert.Contains("LOG_FILES", IO.File.ReadAllText(record))
+                       Assert.DoesNotContain("\", IO.File.ReadAllText(record))
                        f.Close()
                    End Sub)
         Finally
