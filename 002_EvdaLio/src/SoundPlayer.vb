@@ -1,8 +1,10 @@
 ''' <summary>
 ''' The detector's sound: ticks that follow each other at SetFrequency per second, each a short
 ''' burst of a tone of SetClickFrequency x 100 Hz at SetClickVolume per mille of full scale.
-''' A background thread makes 16-bit PCM in chunks of ChunkMS and plays each one through
-''' System.Media.SoundPlayer.PlaySync, keeping to real time.
+''' A background thread makes 16-bit PCM in chunks of ChunkMS and plays each one, keeping to
+''' real time: on Unix it writes them to ALSA's default device, opened once for the run (Mono's
+''' System.Media.SoundPlayer opens a device per clip and never starts a short one); elsewhere
+''' through System.Media.SoundPlayer.PlaySync.
 ''' </summary>
 Public Class SoundPlayer
 
@@ -33,14 +35,28 @@ Public Class SoundPlayer
     End Sub
 
     Private Sub PlayLoop()
+        Dim pcm As IntPtr = IntPtr.Zero
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            ' Without a device the program goes on without sound.
+            If snd_pcm_open(pcm, "default", 0, 0) < 0 Then Return
+            ' S16_LE, interleaved, mono; two chunks of latency, so the card does not run dry
+            ' while the thread waits.
+            snd_pcm_set_params(pcm, 2, 3, 1, SampleRate, 1, 2 * ChunkMS * 1000)
+        End If
         Dim clock As Stopwatch = Stopwatch.StartNew()
         Dim played As Double = 0
         Do
-            Using ms As New IO.MemoryStream(MakeWav(MakeChunk()))
-                Using player As New Media.SoundPlayer(ms)
-                    player.PlaySync()
+            If pcm <> IntPtr.Zero Then
+                Dim samples() As Short = MakeChunk()
+                Dim written As IntPtr = snd_pcm_writei(pcm, samples, New IntPtr(samples.Length))
+                If written.ToInt64() < 0 Then snd_pcm_recover(pcm, CInt(written.ToInt64()), 1)
+            Else
+                Using ms As New IO.MemoryStream(MakeWav(MakeChunk()))
+                    Using player As New Media.SoundPlayer(ms)
+                        player.PlaySync()
+                    End Using
                 End Using
-            End Using
+            End If
             ' Where the device returns at once, wait out the chunk's time.
             played += ChunkMS
             Dim ahead As Integer = CInt(played - clock.Elapsed.TotalMilliseconds)
@@ -90,6 +106,21 @@ Public Class SoundPlayer
             Next
             Return ms.ToArray()
         End Using
+    End Function
+
+    ' ALSA's playback calls (libasound). Frame counts are C longs, IntPtr wide.
+    <Runtime.InteropServices.DllImport("libasound.so.2")>
+    Private Shared Function snd_pcm_open(ByRef pcm As IntPtr, ByVal name As String, ByVal stream As Integer, ByVal mode As Integer) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libasound.so.2")>
+    Private Shared Function snd_pcm_set_params(ByVal pcm As IntPtr, ByVal format As Integer, ByVal access As Integer, ByVal channels As Integer,
+                                               ByVal rate As Integer, ByVal soft_resample As Integer, ByVal latency_us As Integer) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libasound.so.2")>
+    Private Shared Function snd_pcm_writei(ByVal pcm As IntPtr, ByVal buffer() As Short, ByVal frames As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libasound.so.2")>
+    Private Shared Function snd_pcm_recover(ByVal pcm As IntPtr, ByVal err As Integer, ByVal silent As Integer) As Integer
     End Function
 
 End Class

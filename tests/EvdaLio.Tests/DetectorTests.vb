@@ -84,24 +84,31 @@ Public Class DetectorTests
                End Sub)
     End Sub
 
-    ' Job 16: the sound holds as many ticks as its rate gives, at its volume.
+    ' Job 16: the player, started as Form1 starts it, sends ticks at the set rate and volume to
+    ' the sound card, here the ALSA stand-in's PCM file (16-bit mono, 22050 Hz).
     <Fact>
     Public Sub SoundTicksFollowTheRate()
         Dim sp As New SoundPlayer
         sp.SetClickVolume(500)
         sp.SetClickFrequency(5)
-        For Each rate As Integer In {20, 50}
-            sp.SetFrequency(rate)
-            Dim samples As New List(Of Short)
-            For c As Integer = 1 To 10 : samples.AddRange(sp.MakeChunk()) : Next
-            Dim ticks As Integer = 0, quiet As Integer = 100
-            For Each s As Short In samples
-                If s <> 0 And quiet >= 20 Then ticks += 1
-                If s = 0 Then quiet += 1 Else quiet = 0
-            Next
-            Assert.InRange(ticks, rate - 1, rate)
-            Assert.InRange(samples.Max(), 16000, 16384)
+        sp.PlayStart()
+        sp.SetFrequency(20)
+        Threading.Thread.Sleep(2000)
+        ' The second from 0.5 s on.
+        Dim bytes(SoundPlayer.SampleRate * 2 - 1) As Byte
+        Using fs As New IO.FileStream("/tmp/pribevel_sound.raw", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+            fs.Position = SoundPlayer.SampleRate
+            Assert.Equal(bytes.Length, fs.Read(bytes, 0, bytes.Length))
+        End Using
+        Dim ticks As Integer = 0, quiet As Integer = 100, peak As Integer = 0
+        For i As Integer = 0 To bytes.Length - 2 Step 2
+            Dim s As Short = BitConverter.ToInt16(bytes, i)
+            If s <> 0 And quiet >= 20 Then ticks += 1
+            If s = 0 Then quiet += 1 Else quiet = 0
+            peak = Math.Max(peak, CInt(s))
         Next
+        Assert.InRange(ticks, 19, 21)
+        Assert.InRange(peak, 16000, 16384)
     End Sub
 
     ' Jobs 15 and 20: the sliders' values are saved at the close and come back; a bad line leaves the default.
