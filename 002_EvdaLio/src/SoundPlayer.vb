@@ -46,12 +46,12 @@ Public Class SoundPlayer
         Dim clock As Stopwatch = Stopwatch.StartNew()
         Dim played As Double = 0
         Do
+            Dim samples() As Short = MakeChunk()
             If pcm <> IntPtr.Zero Then
-                Dim samples() As Short = MakeChunk()
                 Dim written As IntPtr = snd_pcm_writei(pcm, samples, New IntPtr(samples.Length))
                 If written.ToInt64() < 0 Then snd_pcm_recover(pcm, CInt(written.ToInt64()), 1)
             Else
-                Using ms As New IO.MemoryStream(MakeWav(MakeChunk()))
+                Using ms As New IO.MemoryStream(MakeWav(samples))
                     Using player As New Media.SoundPlayer(ms)
                         player.PlaySync()
                     End Using
