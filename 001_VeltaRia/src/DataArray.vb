@@ -48,7 +48,7 @@ Public Class DataArray
 
     Friend Sub SetNumEntries(n As Integer)
         If n < 0 Then n = 0
-        If n > m_ArrayMaxLength - 1 Then n = m_ArrayMaxLength - 1
+        If n > m_ArrayMaxLength Then n = m_ArrayMaxLength
         m_NumEntries = n
     End Sub
 
@@ -94,7 +94,7 @@ Public Class DataArray
 #Region " Load and Save Buffer "
 
     Friend Sub SaveBuffer()
-        Dim fname As String = LOG.LogFilesSubFolder & Form1.txt_TestName.Text & "_BUFFER.csv"
+        Dim fname As String = LOG.LogFilesSubFolder & LOG.TestFileName() & "_BUFFER.csv"
         SaveBufferTo(fname)
     End Sub
     Friend Sub SaveBufferTo(filename As String)
@@ -126,11 +126,11 @@ Public Class DataArray
         fname = IO.Path.Combine(Application.StartupPath & "\LOG_FILES", fname)
         Dim fnpath As String = fname
         fname = IO.Path.GetFileNameWithoutExtension(LOG.LogFileName)
-        ' Strips both markers so that picking either file gives the same base. For example,
-        ' "Cell1_LOG" becomes "Cell1_", which yields "Cell1_BUFFER.csv" and "Cell1_LOG.txt". Every
-        ' occurrence is removed, including any inside the test name.
-        fname = fname.Replace("BUFFER", "")
-        fname = fname.Replace("LOG", "")
+        ' Strips the marker at the end so that picking either file gives the same base. For example,
+        ' "Cell1_LOG" becomes "Cell1_", which yields "Cell1_BUFFER.csv" and "Cell1_LOG.txt". The
+        ' letters of a marker inside the test name stay.
+        If fname.EndsWith("BUFFER") Then fname = fname.Remove(fname.Length - "BUFFER".Length)
+        If fname.EndsWith("LOG") Then fname = fname.Remove(fname.Length - "LOG".Length)
         fname = fnpath & "\" & fname
         LoadBufferFrom(fname & "BUFFER.csv")
         fname = fname & "LOG.txt"

@@ -52,6 +52,7 @@ Partial Public Class Form1
             End If
 
             LOG.AppendAbortLineToLogFile()
+            DataArray1.SaveBuffer()
             Thread.Sleep(500)
         End If
 
@@ -114,7 +115,7 @@ Partial Public Class Form1
     Private Sub chk_LoadLog_MouseClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_LoadLog.MouseClick
         ' Loading a log is refused while a test is running. The graph is redrawn on the next 100
         ' ms tick through UpdateGraphPaper.
-        If Meter.TestRunning Then Exit Sub
+        If Meter.TestRunning Then chk_LoadLog.Checked = False : Exit Sub
         ' Load the log file
         DataArray1.LoadLogAndBuffer_Dialog()
         UpdateGraphPaper = True

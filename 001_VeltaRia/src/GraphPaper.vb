@@ -232,12 +232,14 @@ Public Class GraphPaper
         ' No data
         If ScaleMin >= ScaleMax Then
             gr.DrawString(" INVALID PARAMS", Font_Scale, Brushes.Black, 24, 24)
+            gr.Dispose()
             Return
         End If
 
         ' No data
         If DataArray1 Is Nothing Then
             gr.DrawString(" FILE NOT FOUND", Font_Scale, Brushes.Black, 24, 24)
+            gr.Dispose()
             PB_TimeGraph.Refresh()
             Return
         End If
@@ -261,7 +263,7 @@ Public Class GraphPaper
         gr.DrawLine(Pen_CenterDivision, xCenterOffset - 1, 18, xCenterOffset - 1, CSng(hpix - BorderDown))
 
         ' Draw horizontal Grid scale and legend
-        Dim deltaLog As Single = CSng(10 ^ Math.Round(Math.Log10(ScaleMin)))
+        Dim deltaLog As Single = CSng(10 ^ Math.Floor(Math.Log10(ScaleMin)))
         Do While deltaLog <= ScaleMax
             For i As Single = 1 To 9 Step 0.5
                 ' Rounding to 3 decimals keeps labels such as 0.001 free of float residue.
@@ -434,6 +436,7 @@ Public Class GraphPaper
 
 
         ' ------------ DRAW THE IMAGE -------------------- TEXTS -----
+        gr.Dispose()
         PB_TimeGraph.Invalidate()
 
 

@@ -125,11 +125,11 @@ Module LOG
     Sub InitLogFile()
         Dim text As String = ""
         ' The invariant-culture start time makes the folder name unique per second. The test name
-        ' is used in the path as typed.
-        LogFilesSubFolder = LogFilesPath & Form1.txt_TestName.Text & "_" & Now.ToString("yyyy-MM-dd_HH-mm-ss",
-                                                                                        CultureInfo.InvariantCulture) & "\"
+        ' is used in the path as TestFileName gives it.
+        LogFilesSubFolder = LogFilesPath & TestFileName() & "_" & Now.ToString("yyyy-MM-dd_HH-mm-ss",
+                                                                               CultureInfo.InvariantCulture) & "\"
         IO.Directory.CreateDirectory(LogFilesSubFolder)
-        LogFileName = LogFilesSubFolder & Form1.txt_TestName.Text & "_LOG.txt"
+        LogFileName = LogFilesSubFolder & TestFileName() & "_LOG.txt"
 
         ' False overwrites any existing file with the same name.
         Dim txt As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(LogFileName, False, New UnicodeEncoding())
@@ -145,6 +145,14 @@ Module LOG
 
         AppendHeaderToLogFile()
     End Sub
+
+    ''' <summary>
+    ''' The test name as the log's folder and files use it: a character that a file name can't hold
+    ''' becomes "_", so "Cell 1/2" gives "Cell 1_2".
+    ''' </summary>
+    Function TestFileName() As String
+        Return String.Join("_", Form1.txt_TestName.Text.Split(IO.Path.GetInvalidFileNameChars()))
+    End Function
 
     Sub OpenLogPath()
         OpenWithDesktop(LogFilesPath)
@@ -171,8 +179,8 @@ Module LOG
     End Function
 
     Sub WriteTextFile(ByVal fname As String, ByVal text As String)
-        ' After this rewrite the log file is ASCII rather than UTF-16.
-        Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(fname, False, New System.Text.ASCIIEncoding())
+        ' The rewrite keeps the log's UTF-16, as every other write of it.
+        Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(fname, False, New UnicodeEncoding())
         sw.Write(text)
         sw.Close()
     End Sub

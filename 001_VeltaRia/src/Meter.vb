@@ -351,6 +351,9 @@ Module Meter
         TestInitialTime = Now
         ' The first integration interval is therefore close to zero.
         TestLastTime = Now
+        ' The load starts from zero drive, not from where the previous test left it.
+        DriveSignal = 0
+        P_OLD = 0
         ReinitESR()
     End Sub
 

@@ -269,6 +269,10 @@ Module Module_SaveLoad
                     Case "Form1_Height"
                         Form1.Height = Val_Int(t)
 
+                    Case "Form1_WindowState"
+                        ' A form saved maximized opens maximized. The size read above is its normal size.
+                        If Val_Int(t) = FormWindowState.Maximized Then Form1.WindowState = FormWindowState.Maximized
+
                     Case "SettingsVisible"
                         ' Only the exact text "True" gives True; anything else, including an empty
                         ' value, gives False.

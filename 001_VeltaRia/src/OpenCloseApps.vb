@@ -110,19 +110,24 @@ Module OpenCloseApps
             '--- I am myself, exiting now... ---
             If p(i).Id = Process.GetCurrentProcess.Id Then Continue For
             ' For each process scan the processes in the list of started and set to be closed
-            For Each process In OpenedProcessesList
-                '--- Extract the name of the app ---
-                Name = System.IO.Path.GetFileNameWithoutExtension(process.Key)
-                '--- compare only the filename ---
-                If p(i).ProcessName.ToLower <> Name.ToLower Then Continue For
-                '--- compare FULL filename ---
-                If p(i).MainModule.FileName.ToLower = process.Key.ToLower Then
-                    ' CloseMainWindow only asks the app to close. Close releases this handle and
-                    ' does not end the process, so the second pass below checks again.
-                    p(i).CloseMainWindow() : p(i).Close()
-                    Exit For
-                End If
-            Next
+            ' Reading ProcessName or MainModule can throw for exited or inaccessible processes. The
+            ' empty Catch skips those processes, so the other apps are still closed.
+            Try
+                For Each process In OpenedProcessesList
+                    '--- Extract the name of the app ---
+                    Name = System.IO.Path.GetFileNameWithoutExtension(process.Key)
+                    '--- compare only the filename ---
+                    If p(i).ProcessName.ToLower <> Name.ToLower Then Continue For
+                    '--- compare FULL filename ---
+                    If p(i).MainModule.FileName.ToLower = process.Key.ToLower Then
+                        ' CloseMainWindow only asks the app to close. Close releases this handle and
+                        ' does not end the process, so the second pass below checks again.
+                        p(i).CloseMainWindow() : p(i).Close()
+                        Exit For
+                    End If
+                Next
+            Catch
+            End Try
         Next
 
 
@@ -132,29 +137,32 @@ Module OpenCloseApps
         For i As Integer = 0 To p.Length - 1
             '--- I am myself, exiting now... ---
             If p(i).Id = Process.GetCurrentProcess.Id Then Continue For
-            For Each process In OpenedProcessesList
-                '--- Extract the name of the app ---
-                Name = System.IO.Path.GetFileNameWithoutExtension(process.Key)
-                '--- Compare only the filename ---
-                If p(i).ProcessName.ToLower <> Name.ToLower Then Continue For
-                '--- Compare FULL filename ---
-                If Not p(i).HasExited Then
-                    If p(i).MainModule.FileName.ToLower = process.Key.ToLower Then
-                        '--- Wait for normal closing ---
-                        If Not p(i).WaitForExit(1000) Then
-                            '--- Do a Kill ---
-                            Try
-                                ' This is reached only if the app ignored the close request for
-                                ' 1000 ms. Each such app adds up to one second, so three hung apps
-                                ' delay exit about 3 s.
-                                p(i).Kill()
-                            Catch ex As Exception
-                            End Try
+            Try
+                For Each process In OpenedProcessesList
+                    '--- Extract the name of the app ---
+                    Name = System.IO.Path.GetFileNameWithoutExtension(process.Key)
+                    '--- Compare only the filename ---
+                    If p(i).ProcessName.ToLower <> Name.ToLower Then Continue For
+                    '--- Compare FULL filename ---
+                    If Not p(i).HasExited Then
+                        If p(i).MainModule.FileName.ToLower = process.Key.ToLower Then
+                            '--- Wait for normal closing ---
+                            If Not p(i).WaitForExit(1000) Then
+                                '--- Do a Kill ---
+                                Try
+                                    ' This is reached only if the app ignored the close request for
+                                    ' 1000 ms. Each such app adds up to one second, so three hung apps
+                                    ' delay exit about 3 s.
+                                    p(i).Kill()
+                                Catch ex As Exception
+                                End Try
+                            End If
+                            Exit For
                         End If
-                        Exit For
                     End If
-                End If
-            Next
+                Next
+            Catch
+            End Try
         Next
 
     End Sub
@@ -240,6 +248,8 @@ Module OpenCloseApps
         ' Process.Start(String) opens through the shell. The loop blocks the calling thread,
         ' polling every 100 ms with no time limit.
         Dim p As Process = Process.Start(fname)
+        ' A handler that reuses a running instance starts no process, and there is nothing to wait for.
+        If p Is Nothing Then Exit Sub
         Do
             Threading.Thread.Sleep(100)
         Loop Until p.HasExited = True

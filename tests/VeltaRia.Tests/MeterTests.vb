@@ -204,11 +204,13 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 8: a stop by hand asks first, then writes the abort line and saves the buffer.
+    ' Job 8: a stop by hand asks first, then writes the abort line and saves the buffer. A "/" in
+    ' the test name becomes "_" in the files' names; the next test's load starts from zero drive.
     <Fact>
     Public Sub ManualStopAsksThenLogsTheAbort()
         UI.Run(Sub()
                    Dim f As Form1 = StartForm()
+                   f.txt_TestName.Text = "Cell 1/2"
                    StartTest(f, 3.0)
                    RunOnBattery(f, 3.0, 0, 0.2, Function() False, 300)
                    AnswerNextMessageBox(DialogResult.No)
@@ -218,7 +220,11 @@ Public Class MeterTests
                    f.chk_StartTest.Checked = False
                    Assert.False(Meter.TestRunning)
                    Assert.Contains("Test aborted by user", LogText())
-                   Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(LOG.LogFileName), "Battery1_BUFFER.csv")))
+                   Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(LOG.LogFileName), "Cell 1_2_BUFFER.csv")))
+                   Assert.True(Meter.DriveSignal > 100)
+                   StartTest(f, 3.0)
+                   Assert.Equal(0.0, Meter.DriveSignal)
+                   Meter.TestRunning = False
                    f.Close()
                End Sub)
     End Sub
@@ -287,7 +293,8 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 12: closing during a test asks first; then the abort is logged, the slots reset and the INI saved.
+    ' Job 12: closing during a test asks first; then the abort is logged, the buffer and the INI saved
+    ' and the slots reset.
     <Fact>
     Public Sub CloseDuringTestAsksThenCleansUp()
         UI.Run(Sub()
@@ -303,6 +310,7 @@ Public Class MeterTests
                    f.Close()
                    Assert.False(f.Visible)
                    Assert.Contains("Test aborted by user", LogText())
+                   Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(LOG.LogFileName), "Battery1_BUFFER.csv")))
                    Assert.Equal(0, Slots.ReadSlot(2))
                    Assert.True(IO.File.Exists(Ini))
                    Meter.TestRunning = False
