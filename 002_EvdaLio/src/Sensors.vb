@@ -31,7 +31,8 @@ Module Sensors
     Dim diff As Double = RawValue1 - RawValue2
     ' Abs drops the sign, so swapping slots 1 and 2 gives the same input; readings 2.5 and 3.0
     ' give 0.5.
-    SmoothValue_Pow_Adaptive(FinalValue - ZeroValue, Math.Abs(diff), 1)
+    ' The reading less the zero is smoothed into FinalValue.
+    SmoothValue_Pow_Adaptive(FinalValue, Math.Abs(diff) - ZeroValue, 1)
 
   End Sub
 

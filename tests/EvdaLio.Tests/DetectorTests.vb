@@ -147,4 +147,15 @@ Public Class DetectorTests
                End Sub)
     End Sub
 
+    ' Sensors: the difference of slots 1 and 2 becomes FinalValue.
+    <Fact>
+    Public Sub SensorsTurnTheSlotsIntoFinalValue()
+        Slots.WriteSlot(1, 3)
+        Slots.WriteSlot(2, 2.5)
+        Sensors.FinalValue = 0
+        Sensors.ReadSensors()
+        Assert.Equal(0.5, Sensors.FinalValue, 3)
+        Slots.WriteSlot(2, 0)
+    End Sub
+
 End Class
