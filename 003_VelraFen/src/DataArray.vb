@@ -54,7 +54,7 @@ Public Class DataArray
 
     Friend Sub SetNumEntries(ByVal n As Integer)
         If n < 0 Then n = 0
-        If n > m_ArrayMaxLength - 1 Then n = m_ArrayMaxLength - 1
+        If n > m_ArrayMaxLength Then n = m_ArrayMaxLength
         m_NumEntries = n
     End Sub
     Friend Function GetNumEntries() As Integer

@@ -118,7 +118,7 @@ Public Class GraphPaper
 
     Public Function LogYToValue(ByVal Y As Double) As Double
         Dim H As Double = (hpix - BorderDown - BorderUp)
-        Return Math.Pow(ScaleMin, (BorderUp - Y) / H) * Math.Pow(ScaleMax, (hpix - BorderDown - Y) / H)
+        Return Math.Pow(ScaleMin, (Y - BorderUp) / H) * Math.Pow(ScaleMax, (hpix - BorderDown - Y) / H)
     End Function
 
     Friend Sub UpdateTimeGraph()
@@ -157,11 +157,13 @@ Public Class GraphPaper
         ' negative.
         If ScaleMin >= ScaleMax Then
             g.DrawString(" INVALID PARAMS", Font_Scale, Brushes.Black, 24, 24)
+            g.Dispose()
             Return
         End If
 
         If GraphPaperModule.DataArray1 Is Nothing Then
             g.DrawString(" FILE NOT FOUND", Font_Scale, Brushes.Black, 24, 24)
+            g.Dispose()
             PB_TimeGraph.Refresh()
             Return
         End If
@@ -183,9 +185,9 @@ Public Class GraphPaper
         g.DrawLine(Pen_CenterDivision, x0 - 1, 18, x0 - 1, hpix - BorderDown)
         g.DrawString("PPM", Font_Scale, Brushes.Black, 1, 1)
 
-        ' The grid starts at the decade nearest ScaleMin and steps through 1 to 9 in halves within
+        ' The grid starts at the decade at or below ScaleMin and steps through 1 to 9 in halves within
         ' each decade.
-        y1 = CSng(Math.Pow(10, Math.Round(Math.Log10(ScaleMin))))
+        y1 = CSng(Math.Pow(10, Math.Floor(Math.Log10(ScaleMin))))
         Do While y1 <= ScaleMax
 
             fu = 1
@@ -345,6 +347,7 @@ Public Class GraphPaper
         ' A fixed en-US culture keeps month names the same on any system culture.
         Dim s1 As String = p.Time.ToString("dd MMM yyyy HH:mm:ss", Globalization.CultureInfo.CreateSpecificCulture("en-US"))
         DrawHilightedString(g, s1, Brush_HilightText, x0 - 9, 0, HorizontalAlignment.Center)
+        g.Dispose()
 
         PB_TimeGraph.Invalidate()
     End Sub

@@ -57,7 +57,10 @@ Module GraphPaperModule
             '  during drawing and used to display the graph paper
             ' ----------------------------------------------------------------
             If .Image Is Nothing OrElse .Image.Width <> .ClientSize.Width OrElse .Image.Height <> .ClientSize.Height Then
+                ' The bitmap that is replaced is released once the PictureBox holds the new one.
+                Dim oldImage As Drawing.Image = .Image
                 .Image = New Drawing.Bitmap(.ClientRectangle.Width, .ClientRectangle.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+                If oldImage IsNot Nothing Then oldImage.Dispose()
             End If
 
         End With

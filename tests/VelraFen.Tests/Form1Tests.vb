@@ -23,19 +23,23 @@ Public Class Form1Tests
                End Sub)
     End Sub
 
-    ' Job 22: the wheel on the graph zooms the time axis; a drag on the left border moves the top of the scale.
+    ' Job 22: the wheel on the graph zooms the time axis; a drag on the left border moves the top of the
+    ' scale. A row of the graph reads back as the value drawn there.
     <Fact>
     Public Sub WheelAndDragChangeTheScales()
         UI.Run(Sub()
                    Dim f As Form1 = Global.VelraFen.My.MyProject.Forms.Form1
                    f.Show()
                    ScaleHorizontal = 1
+                   ScaleMin = 2
                    ScaleMax = 1000
                    Raise(f.pbox_TimeGraph, "MouseWheel", New MouseEventArgs(MouseButtons.None, 0, 200, 100, 120))
                    Assert.Equal(0.7F, ScaleHorizontal, 3)
                    Raise(f.pbox_TimeGraph, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
                    Raise(f.pbox_TimeGraph, "MouseMove", New MouseEventArgs(MouseButtons.Left, 0, 10, 30, 0))
                    Assert.Equal(1400, ScaleMax, 1)
+                   Assert.Equal(10, GraphPaper1.LogYToValue(GraphPaper1.ValueToLogY(10)), 3)
+                   ScaleMin = 1
                    f.Close()
                End Sub)
     End Sub
