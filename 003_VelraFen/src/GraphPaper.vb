@@ -93,10 +93,10 @@ Public Class GraphPaper
     End Sub
 
     Friend Sub ShowTimePoint(ByVal time As DateTime)
-        Dim indMax As Integer = CInt(DataArray1.GetNumEntries() - 1)
+        Dim indMax As Integer = DataArray1.GetNumEntries() - 1
         For i = 0 To indMax
-            Dim p As DataArray.DataSample = DataArray1.GetElement(i)
-            If p.Time.Subtract(time).TotalMilliseconds >= 0 Then
+            Dim sample As DataArray.DataSample = DataArray1.GetElement(i)
+            If sample.Time.Subtract(time).TotalMilliseconds >= 0 Then
                 ' DeltaSamples counts back from the newest entry, so the first sample at or after
                 ' time becomes the centre column. If every sample is earlier, nothing changes.
                 DeltaSamples = DataArray1.GetNumEntries() - i - 1
@@ -131,11 +131,11 @@ Public Class GraphPaper
         Static indexLastTraced As Integer
         Dim indexCenter As Integer
         Dim f As Single
-        Dim p As DataArray.DataSample
-        Dim numLabelsLeft As Integer = 2
-        Dim y1 As Single
+        Dim sample As DataArray.DataSample
+        Dim offset As Integer = 2
+        Dim decade As Single
         Dim lastTracedTime As DateTime = Nothing
-        Dim indexTrace As Integer
+        Dim xPrev As Integer
         Dim g As Graphics
 
         ' The threshold is in seconds. For example, with ScaleHorizontal 10 and RowTimeMS 1000, it
@@ -144,7 +144,7 @@ Public Class GraphPaper
         hpix = PB_TimeGraph.Image.Height
         wpix = PB_TimeGraph.Image.Width
 
-        Dim x0 As Single = CInt(BorderLeft + (wpix - BorderLeft) / 2)
+        Dim xCenterOffset As Single = CInt(BorderLeft + (wpix - BorderLeft) / 2)
 
         If hpix < 1 Or wpix < 1 Then
             Return
@@ -168,98 +168,97 @@ Public Class GraphPaper
             Return
         End If
 
-        p = New DataArray.DataSample
-        Dim j As Integer
-        Dim fu, fu1, fu2, fu3 As Single
-        Dim yu1, yu2, yu3, fu1val As Single
+        Dim index As Integer
+        Dim mantissa, v1, v2, v3 As Single
+        Dim y1, y2, y3, gridValue As Single
 
         'draw vertical scales
         indexCenter = CInt(GraphPaperModule.DataArray1.GetNumEntries() - 1 - DeltaSamples)
 
-        p = GraphPaperModule.DataArray1.GetElement(indexCenter)
-        f = indexCenter - GraphPaperModule.ScaleHorizontal * (x0 - BorderLeft - numLabelsLeft)
+        sample = GraphPaperModule.DataArray1.GetElement(indexCenter)
+        f = indexCenter - GraphPaperModule.ScaleHorizontal * (xCenterOffset - BorderLeft - offset)
         ' f is snapped to a multiple of ScaleHorizontal, so the samples picked for each column
         ' stay on the same grid when DeltaSamples changes.
         f = CInt(f / GraphPaperModule.ScaleHorizontal) * GraphPaperModule.ScaleHorizontal
 
-        g.DrawLine(Pen_CenterDivision, x0 - 1, 18, x0 - 1, hpix - BorderDown)
+        g.DrawLine(Pen_CenterDivision, xCenterOffset - 1, 18, xCenterOffset - 1, hpix - BorderDown)
         g.DrawString("PPM", Font_Scale, Brushes.Black, 1, 1)
 
         ' The grid starts at the decade at or below ScaleMin and steps through 1 to 9 in halves within
         ' each decade.
-        y1 = CSng(Math.Pow(10, Math.Floor(Math.Log10(ScaleMin))))
-        Do While y1 <= ScaleMax
+        decade = CSng(Math.Pow(10, Math.Floor(Math.Log10(ScaleMin))))
+        Do While decade <= ScaleMax
 
-            fu = 1
+            mantissa = 1
             Do
                 ' Rounding to three decimals removes float noise from the labels of sub-1 values.
-                fu1val = CSng(Math.Round(1000 * y1 * fu) / 1000)
+                gridValue = CSng(Math.Round(1000 * decade * mantissa) / 1000)
 
-                yu1 = ValueToLogY(fu1val)
+                y1 = ValueToLogY(gridValue)
 
-                If yu1 <= hpix - BorderDown Then
+                If y1 <= hpix - BorderDown Then
                     ' 2 and 5 become major lines only when the range is narrow enough, and every
                     ' half step does when it is very narrow.
-                    If fu = 1 Or ((ScaleMax / ScaleMin < hpix * 5) And (fu = 2 Or fu = 5)) Or ScaleMax / ScaleMin < hpix * 0.02 Then
-                        g.DrawLine(Pen_Scale1, CSng(BorderLeft), yu1, wpix + 1, yu1)
+                    If mantissa = 1 Or ((ScaleMax / ScaleMin < hpix * 5) And (mantissa = 2 Or mantissa = 5)) Or ScaleMax / ScaleMin < hpix * 0.02 Then
+                        g.DrawLine(Pen_Scale1, BorderLeft, y1, wpix + 1, y1)
                         Dim s As String
-                        If fu1val > 999999 Then
-                            s = (fu1val / 1000000).ToString("0") & "M"
-                        ElseIf fu1val > 999 Then
-                            s = (fu1val / 1000).ToString("0") & "k"
+                        If gridValue > 999999 Then
+                            s = (gridValue / 1000000).ToString("0") & "M"
+                        ElseIf gridValue > 999 Then
+                            s = (gridValue / 1000).ToString("0") & "k"
                         Else
-                            s = fu1val.ToString(GCI)
+                            s = gridValue.ToString(GCI)
                         End If
 
                         ' Labels close to the top are skipped so they do not overlap the PPM
                         ' caption.
-                        If yu1 > BorderUp + 20 Then
+                        If y1 > BorderUp + 20 Then
                             Dim w As Single = g.MeasureString(s, Font_Scale).Width
-                            g.DrawString(s, Font_Scale, Brushes.Black, BorderLeft - 2 - w, yu1 - 8)
+                            g.DrawString(s, Font_Scale, Brushes.Black, BorderLeft - 2 - w, y1 - 8)
                         End If
 
-                    ElseIf fu Mod 5 = 0 Then
-                        g.DrawLine(Pen_Scale2, CSng(BorderLeft), yu1, wpix + 1, yu1)
-                    ElseIf CInt(fu) = fu Then
-                        g.DrawLine(Pen_Scale3, CSng(BorderLeft), yu1, wpix + 1, yu1)
+                    ElseIf mantissa Mod 5 = 0 Then
+                        g.DrawLine(Pen_Scale2, BorderLeft, y1, wpix + 1, y1)
+                    ElseIf CInt(mantissa) = mantissa Then
+                        g.DrawLine(Pen_Scale3, BorderLeft, y1, wpix + 1, y1)
                     End If
                 End If
 
-                If fu1val >= ScaleMax Then Exit Do
-                fu += 0.5
-            Loop While fu <= 9
+                If gridValue >= ScaleMax Then Exit Do
+                mantissa += 0.5
+            Loop While mantissa <= 9
 
-            y1 *= 10
+            decade *= 10
         Loop
 
         g.DrawLine(Pen_Scale1, BorderLeft + 2, BorderUp, BorderLeft + 2, hpix - BorderDown)
         g.DrawLine(Pen_Scale1, BorderLeft, hpix - BorderDown, wpix + 1, hpix - BorderDown)
 
-        Dim x0c As Integer = CInt(wpix / 2) - 1
+        Dim xCenter As Integer = CInt(wpix / 2) - 1
         g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-        indexTrace = -1
+        xPrev = -1
 
-        Dim py1 As Single = 0.0
-        Dim py2 As Single = 0.0
-        Dim py3 As Single = 0.0
+        Dim y1Prev As Single = 0.0
+        Dim y2Prev As Single = 0.0
+        Dim y3Prev As Single = 0.0
         ' Each pixel column advances f by ScaleHorizontal samples.
-        For i = BorderLeft + numLabelsLeft To wpix + CInt(1 / GraphPaperModule.ScaleHorizontal)
+        For i = BorderLeft + offset To wpix + CInt(1 / GraphPaperModule.ScaleHorizontal)
             f += GraphPaperModule.ScaleHorizontal
-            j = CInt(f - 0.5)
+            index = CInt(f - 0.5)
 
             ' Columns before the first sample are left empty, and past the last sample the last
             ' one is repeated.
-            If j < 0 Then Continue For
-            If j > DataArray1.GetNumEntries() - 1 Then j = CInt(DataArray1.GetNumEntries() - 1)
+            If index < 0 Then Continue For
+            If index > DataArray1.GetNumEntries() - 1 Then index = DataArray1.GetNumEntries() - 1
 
-            Dim p1 As DataArray.DataSample = GraphPaperModule.DataArray1.GetElement(j)
+            Dim columnSample As DataArray.DataSample = GraphPaperModule.DataArray1.GetElement(index)
 
-            fu1 = p1.LAI
-            fu2 = p1.LAF
-            fu3 = p1.LAS
+            v1 = columnSample.LAI
+            v2 = columnSample.LAF
+            v3 = columnSample.LAS
 
-            If i >= x0c AndAlso p.Time = Nothing Then
-                p = GraphPaperModule.DataArray1.GetElement(j)
+            If i >= xCenter AndAlso sample.Time = Nothing Then
+                sample = GraphPaperModule.DataArray1.GetElement(index)
             End If
             Dim timeLabelsY As Single
 
@@ -272,81 +271,81 @@ Public Class GraphPaper
                 ' 10-second marks are drawn. When zoomed in, a mark is drawn for every second.
                 If GraphPaperModule.ScaleHorizontal > 20 Then
 
-                    If p1.Time.Hour <> lastTracedTime.Hour Then
-                        g.DrawLine(Pen_Hours, CInt(i), BorderUp, CInt(i), hpix - BorderDown)
+                    If columnSample.Time.Hour <> lastTracedTime.Hour Then
+                        g.DrawLine(Pen_Hours, i, BorderUp, i, hpix - BorderDown)
                         ' Above 1000 samples per pixel, the "h" suffix is dropped to save space.
                         If GraphPaperModule.ScaleHorizontal > 1000 Then
-                            g.DrawString(p1.Time.Hour.ToString(), Font_Scale, Brush_Text, CSng(i - 9), timeLabelsY)
+                            g.DrawString(columnSample.Time.Hour.ToString(), Font_Scale, Brush_Text, i - 9, timeLabelsY)
                         Else
-                            g.DrawString(p1.Time.Hour.ToString() & "h", Font_Scale, Brush_Text, CSng(i - 9), timeLabelsY)
+                            g.DrawString(columnSample.Time.Hour.ToString() & "h", Font_Scale, Brush_Text, i - 9, timeLabelsY)
                         End If
                     End If
-                    If p1.Time.Minute \ 10 <> lastTracedTime.Minute \ 10 And GraphPaperModule.ScaleHorizontal < 300 Then
-                        g.DrawLine(Pen_Minutes, CInt(i), BorderUp, CInt(i), hpix - BorderDown)
+                    If columnSample.Time.Minute \ 10 <> lastTracedTime.Minute \ 10 And GraphPaperModule.ScaleHorizontal < 300 Then
+                        g.DrawLine(Pen_Minutes, i, BorderUp, i, hpix - BorderDown)
                     End If
 
                 ElseIf GraphPaperModule.ScaleHorizontal > 0.7 Then
 
-                    If p1.Time.Minute <> lastTracedTime.Minute Then
-                        g.DrawLine(Pen_Minutes, CInt(i), BorderUp, CInt(i), hpix - BorderDown)
-                        g.DrawString(p1.Time.Minute.ToString() & "m", Font_Scale, Brush_Text, CSng(i - 8), timeLabelsY)
+                    If columnSample.Time.Minute <> lastTracedTime.Minute Then
+                        g.DrawLine(Pen_Minutes, i, BorderUp, i, hpix - BorderDown)
+                        g.DrawString(columnSample.Time.Minute.ToString() & "m", Font_Scale, Brush_Text, i - 8, timeLabelsY)
                     End If
-                    If p1.Time.Second \ 10 <> lastTracedTime.Second \ 10 And GraphPaperModule.ScaleHorizontal < 10 Then
-                        g.DrawLine(Pen_Seconds, CInt(i), BorderUp, CInt(i), hpix - BorderDown)
+                    If columnSample.Time.Second \ 10 <> lastTracedTime.Second \ 10 And GraphPaperModule.ScaleHorizontal < 10 Then
+                        g.DrawLine(Pen_Seconds, i, BorderUp, i, hpix - BorderDown)
                     End If
 
                 Else
 
-                    If p1.Time.Second <> lastTracedTime.Second Then
-                        g.DrawLine(Pen_Seconds, CInt(i), BorderUp, CInt(i), hpix - BorderDown)
-                        g.DrawString(p1.Time.Second.ToString().PadLeft(2), Font_Scale, Brush_Text, CSng(i - 8), timeLabelsY)
+                    If columnSample.Time.Second <> lastTracedTime.Second Then
+                        g.DrawLine(Pen_Seconds, i, BorderUp, i, hpix - BorderDown)
+                        g.DrawString(columnSample.Time.Second.ToString().PadLeft(2), Font_Scale, Brush_Text, i - 8, timeLabelsY)
                     End If
 
                 End If
 
-                If Math.Abs(p1.Time.Subtract(lastTracedTime).TotalSeconds) > timeGapThreshold Then
-                    g.DrawLine(Pen_TimeGap, CInt(i), CInt(BorderUp), CInt(i), CInt(hpix - BorderDown))
+                If Math.Abs(columnSample.Time.Subtract(lastTracedTime).TotalSeconds) > timeGapThreshold Then
+                    g.DrawLine(Pen_TimeGap, i, BorderUp, i, hpix - BorderDown)
                     ' After rotation the coordinates swap, so X is the negated height and Y is the
                     ' column. ResetTransform must follow before more drawing.
                     g.RotateTransform(-90)
-                    g.DrawString("TimeGap", Font_Scale, Brushes.White, -(hpix - 8 - BorderDown), CInt(i - 7))
+                    g.DrawString("TimeGap", Font_Scale, Brushes.White, -(hpix - 8 - BorderDown), i - 7)
                     g.ResetTransform()
                 End If
 
             End If
 
-            lastTracedTime = p1.Time
+            lastTracedTime = columnSample.Time
 
             ' Below one sample per pixel, several columns share one sample, so only one trace
             ' point is drawn per sample.
-            If j <> indexLastTraced Then
-                indexLastTraced = j
+            If index <> indexLastTraced Then
+                indexLastTraced = index
                 ' A -999 reading stores no point, so the next segment runs from the last valid
                 ' point across the missing samples.
-                If fu1 = -999 Or fu2 = -999 Or fu3 = -999 Then
+                If v1 = -999 Or v2 = -999 Or v3 = -999 Then
                     Continue For
                 End If
-                yu1 = ValueToLogY(fu1)
-                yu2 = ValueToLogY(fu2)
-                yu3 = ValueToLogY(fu3)
+                y1 = ValueToLogY(v1)
+                y2 = ValueToLogY(v2)
+                y3 = ValueToLogY(v3)
 
-                If indexTrace >= 0 Then
-                    g.DrawLine(Pen_Trace1, indexTrace, py1, CSng(i), yu1)
-                    g.DrawLine(Pen_Trace2, indexTrace, py2, CSng(i), yu2)
-                    g.DrawLine(Pen_Trace3, indexTrace, py3, CSng(i), yu3)
+                If xPrev >= 0 Then
+                    g.DrawLine(Pen_Trace1, xPrev, y1Prev, i, y1)
+                    g.DrawLine(Pen_Trace2, xPrev, y2Prev, i, y2)
+                    g.DrawLine(Pen_Trace3, xPrev, y3Prev, i, y3)
                 End If
 
-                indexTrace = CInt(i)
-                py1 = yu1
-                py2 = yu2
-                py3 = yu3
+                xPrev = i
+                y1Prev = y1
+                y2Prev = y2
+                y3Prev = y3
             End If
         Next
 
 
         ' A fixed en-US culture keeps month names the same on any system culture.
-        Dim s1 As String = p.Time.ToString("dd MMM yyyy HH:mm:ss", Globalization.CultureInfo.CreateSpecificCulture("en-US"))
-        DrawHilightedString(g, s1, Brush_HilightText, x0 - 9, 0, HorizontalAlignment.Center)
+        Dim timeText As String = sample.Time.ToString("dd MMM yyyy HH:mm:ss", Globalization.CultureInfo.CreateSpecificCulture("en-US"))
+        DrawHilightedString(g, timeText, Brush_HilightText, xCenterOffset - 9, 0, HorizontalAlignment.Center)
         g.Dispose()
 
         PB_TimeGraph.Invalidate()
