@@ -110,19 +110,19 @@ Public Class Form1
 
     ''' <summary>
     ''' Collects wheel deltas until a whole 120-unit notch is reached, so fine-step mice still zoom.
-    ''' Example: deltas 40, 40 and 50 return 0, 0 and 1, and the leftover 10 is dropped when S is
-    ''' reset.
+    ''' Example: deltas 40, 40 and 50 return 0, 0 and 1, and the leftover 10 is dropped when the count
+    ''' is reset.
     ''' </summary>
     Friend Function CorrectMicrometricMouse(ByVal Delta As Integer) As Integer
-        Static S As Integer
-        S += Delta
-        If Math.Abs(S) < 120 Then
+        Static MouseMicrometricCount As Integer
+        MouseMicrometricCount += Delta
+        If Math.Abs(MouseMicrometricCount) < 120 Then
             Return 0
         Else
-            ' Integer division truncates toward zero, so S = -250 gives -2.
-            Dim V As Integer = S \ 120
-            S = 0
-            Return V
+            ' Integer division truncates toward zero, so a count of -250 gives -2.
+            Dim Notches As Integer = MouseMicrometricCount \ 120
+            MouseMicrometricCount = 0
+            Return Notches
         End If
     End Function
 
