@@ -78,7 +78,7 @@ Public Class DataArray
     End Sub
 
     Friend Sub FillWithInvalidData()
-        Dim ds As New DataSample( -999,  -999,  -999, Nothing)
+        Dim ds As New DataSample(-999, -999, -999, Nothing)
         For i = 0 To m_ArrayMaxLength - 1
             m_DataArray(i) = ds
         Next
@@ -198,14 +198,13 @@ Public Class DataArray
                 If reader.EndOfStream Then Exit For
                 Dim line As String = reader.ReadLine()
                 Dim parts() As String = line.Split(",")
-                Dim x As Integer = i
                 If parts.Length = 4 Then
-                    m_DataArray(x).Time = ParseFileDateFromString(parts(0))
+                    m_DataArray(i).Time = ParseFileDateFromString(parts(0))
                     ' Values are read back in reverse field order because SaveBufferTo writes V3,
                     ' V2, V1. Val skips the space left by the ", " separator.
-                    m_DataArray(x).V3 = Val(parts(1))
-                    m_DataArray(x).V2 = Val(parts(2))
-                    m_DataArray(x).V1 = Val(parts(3))
+                    m_DataArray(i).V3 = Val(parts(1))
+                    m_DataArray(i).V2 = Val(parts(2))
+                    m_DataArray(i).V1 = Val(parts(3))
                 End If
             Next
             ' Reset to 0 so later AddElement calls overwrite the loaded data from the start.

@@ -133,7 +133,6 @@ Module LOG
 
         ' False overwrites any existing file with the same name.
         Dim txt As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(LogFileName, False, New UnicodeEncoding())
-        text = ""
         text = text & "# ============================================================" & vbCrLf
         text = text & "#  Battery Meter - LOG " & vbCrLf
         text = text & "# ============================================================" & vbCrLf

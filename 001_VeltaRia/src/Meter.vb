@@ -361,14 +361,14 @@ Module Meter
         Dim V As Double = InputVoltage
         Dim I As Double = InputCurrent
 
-        Dim T1 As DateTime = Now
+        Dim TickTime As DateTime = Now
         ' Wall-clock seconds since the previous tick. 2 A for 0.5 s adds 2 * 0.5 / 3600 = 0.000278
         ' Ah.
-        Dim TT As Double = T1.Subtract(TestLastTime).TotalSeconds
-        TestLastTime = T1
+        Dim TickSeconds As Double = TickTime.Subtract(TestLastTime).TotalSeconds
+        TestLastTime = TickTime
 
-        CapacityAmpereHour += I * TT / 3600
-        CapacityWattHour += I * V * TT / 3600
+        CapacityAmpereHour += I * TickSeconds / 3600
+        CapacityWattHour += I * V * TickSeconds / 3600
         ' Initial values are captured once the initial ESR measurement has finished and the load
         ' has settled.
         If InitialVoltage = 0 AndAlso

@@ -283,9 +283,9 @@ Module Module_SaveLoad
                     Case "ScaleMin"
                         GraphPaperModule.ScaleMin = Val_Single(t)
                     Case "ScaleHorizontal"
-                        GraphPaperModule.GraphPaper1.SetHorizontalScale(Val_Single((t)))
+                        GraphPaperModule.GraphPaper1.SetHorizontalScale(Val_Single(t))
                     Case "DeltaSamples"
-                        GraphPaperModule.DeltaSamples = Val_Single((t))
+                        GraphPaperModule.DeltaSamples = Val_Single(t)
 
                     ' --- Meter ---
                     Case "SlotCurrentOut"
