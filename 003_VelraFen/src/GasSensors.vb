@@ -68,13 +68,13 @@ Public Class GasSensor
             Case HardwareTypes.V5_Res4700_10k
                 Vcc = 5
                 R1 = 4700                               ' Pullup resistor
-                I = V / (10000)                         ' I through pulldown Rx
+                I = V / 10000                           ' I through pulldown Rx
                 SensorRes = (Vcc - V) / I - R1
             Case HardwareTypes.V5_Res10k_22k
                 Vcc = 5
                 R1 = 10000                              ' Pullup resistor
                 I = V / 22000                           ' I through pulldown Rx
-                SensorRes = (5 - V) / I - R1
+                SensorRes = (Vcc - V) / I - R1
             Case HardwareTypes.V33_Res10k
                 Vcc = 3.3
                 R1 = 0                                  ' Pulldown resistor R1 = 0

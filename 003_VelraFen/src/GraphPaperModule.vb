@@ -82,7 +82,7 @@ Module GraphPaperModule
             ' an hour has passed since our timer started loading data
             ' ---------------------------------------------------------
             Dim DeltaDateTime As TimeSpan = TimeSpan.FromMilliseconds(millisec)
-            VertScaleHourAndMin = Math.Floor(DeltaDateTime.TotalHours).ToString & "h " & Math.Floor(DeltaDateTime.Minutes).ToString _
+            VertScaleHourAndMin = Math.Floor(DeltaDateTime.TotalHours).ToString & "h " & DeltaDateTime.Minutes.ToString _
                                   & "m " & DeltaDateTime.Seconds.ToString & "s"
         ElseIf millisec >= 60000 Then
             ' In this case, it has been less than 1 hr, but has been more than a minute.
