@@ -30,7 +30,7 @@ Public Class DetectorTests
         Return -1
     End Function
 
-    ' Jobs 14 and 15: a change of slot 1 makes Value rise, and auto-zero brings it back, faster
+    ' A change of slot 1 makes Value rise, and auto-zero brings it back, faster
     ' with a larger AutoZero.
     <Fact>
     Public Sub ValueRisesAndAutoZeroBringsItBack()
@@ -46,7 +46,7 @@ Public Class DetectorTests
                End Sub)
     End Sub
 
-    ' Job 15: Gain scales the value; job 18: a double-click on the values makes the reading zero.
+    ' Gain scales the value; a double-click on the values makes the reading zero.
     <Fact>
     Public Sub GainScalesAndDoubleClickZeroes()
         UI.Run(Sub()
@@ -66,7 +66,7 @@ Public Class DetectorTests
                End Sub)
     End Sub
 
-    ' Job 17: RUN adds the value to the graph's data; off, nothing is added.
+    ' RUN adds the value to the graph's data; off, nothing is added.
     <Fact>
     Public Sub RunAddsSamplesToTheGraph()
         UI.Run(Sub()
@@ -84,7 +84,7 @@ Public Class DetectorTests
                End Sub)
     End Sub
 
-    ' Job 16: the player, started as Form1 starts it, sends ticks at the set rate and volume to
+    ' The player, started as Form1 starts it, sends ticks at the set rate and volume to
     ' the sound card, here the ALSA stand-in's PCM file (16-bit mono, 22050 Hz).
     <Fact>
     Public Sub SoundTicksFollowTheRate()
@@ -111,7 +111,7 @@ Public Class DetectorTests
         Assert.InRange(peak, 16000, 16384)
     End Sub
 
-    ' Jobs 15 and 20: the sliders' values are saved at the close and come back; a bad line leaves the default.
+    ' The sliders' values are saved at the close and come back; a bad line leaves the default.
     <Fact>
     Public Sub SlidersComeBackAtTheNextStart()
         UI.Run(Sub()
@@ -131,7 +131,7 @@ Public Class DetectorTests
                End Sub)
     End Sub
 
-    ' Job 19: the wheel zooms the time axis; a drag on the upper left border moves the top of the scale.
+    ' The wheel zooms the time axis; a drag on the upper left border moves the top of the scale.
     <Fact>
     Public Sub WheelAndDragChangeTheScales()
         UI.Run(Sub()

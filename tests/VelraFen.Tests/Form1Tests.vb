@@ -1,6 +1,6 @@
 Public Class Form1Tests
 
-    ' Job 21: slot 900 through Form1's timer to Sensor1's resistance and PPM and to the graph.
+    ' Slot 900 through Form1's timer to Sensor1's resistance and PPM and to the graph.
     <Fact>
     Public Sub SlotValueIsShownAsPpmAndDrawn()
         UI.Run(Sub()
@@ -23,7 +23,7 @@ Public Class Form1Tests
                End Sub)
     End Sub
 
-    ' Job 22: the wheel on the graph zooms the time axis; a drag on the left border moves the top of the
+    ' The wheel on the graph zooms the time axis; a drag on the left border moves the top of the
     ' scale. A row of the graph reads back as the value drawn there.
     <Fact>
     Public Sub WheelAndDragChangeTheScales()

@@ -57,7 +57,7 @@ Public Class MeterTests
         Return IO.File.ReadAllText(LOG.LogFileName)
     End Function
 
-    ' Job 1: the slots' raw values become the shown voltage, current and power.
+    ' The slots' raw values become the shown voltage, current and power.
     <Fact>
     Public Sub SlotsAreShownAsVoltageCurrentAndPower()
         UI.Run(Sub()
@@ -70,7 +70,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 2: the settings button opens and closes the panel.
+    ' The settings button opens and closes the panel.
     <Fact>
     Public Sub SettingsPanelOpensAndCloses()
         UI.Run(Sub()
@@ -87,7 +87,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 3: an edited setting reaches Meter, is saved and comes back at the next start.
+    ' An edited setting reaches Meter, is saved and comes back at the next start.
     <Fact>
     Public Sub EditedSettingReachesMeterAndComesBack()
         UI.Run(Sub()
@@ -108,7 +108,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 3: each load type derives the two other quantities from the one it keeps.
+    ' Each load type derives the two other quantities from the one it keeps.
     <Fact>
     Public Sub LoadTypeDerivesTheOtherValues()
         UI.Run(Sub()
@@ -133,7 +133,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 4: the battery type sets the voltage scale and one commutation slot, and is saved.
+    ' The battery type sets the voltage scale and one commutation slot, and is saved.
     <Fact>
     Public Sub BatteryTypeSetsScaleAndCommutationSlots()
         UI.Run(Sub()
@@ -150,7 +150,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 5: START TEST is refused below the minimum voltage.
+    ' START TEST is refused below the minimum voltage.
     <Fact>
     Public Sub StartIsRefusedBelowMinimumVoltage()
         UI.Run(Sub()
@@ -164,7 +164,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Jobs 5 and 7: a whole discharge test regulates the load, logs and ends by itself.
+    ' A whole discharge test regulates the load, logs and ends by itself.
     <Fact>
     Public Sub DischargeTestRunsToItsEnd()
         UI.Run(Sub()
@@ -187,7 +187,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 6: TEST ESR NOW measures the internal resistance again during a test.
+    ' TEST ESR NOW measures the internal resistance again during a test.
     <Fact>
     Public Sub EsrIsMeasuredOnRequest()
         UI.Run(Sub()
@@ -204,7 +204,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 8: a stop by hand asks first, then writes the abort line and saves the buffer. A "/" in
+    ' A stop by hand asks first, then writes the abort line and saves the buffer. A "/" in
     ' the test name becomes "_" in the files' names; the next test's load starts from zero drive.
     <Fact>
     Public Sub ManualStopAsksThenLogsTheAbort()
@@ -229,7 +229,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 9: a saved test (the INI's log) is loaded at start into the graph and the fields.
+    ' A saved test (the INI's log) is loaded at start into the graph and the fields.
     <Fact>
     Public Sub SavedTestIsLoadedBack()
         Dim folder As String = IO.Path.Combine(Application.StartupPath, "LOG_FILES", "Saved")
@@ -252,7 +252,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 10: FOLDER hands the log folder to the desktop's opener.
+    ' FOLDER hands the log folder to the desktop's opener.
     <Fact>
     Public Sub FolderIsHandedToTheOpener()
         Dim bin As String = IO.Path.Combine(IO.Path.GetTempPath(), "opener")
@@ -277,7 +277,7 @@ Public Class MeterTests
         End Try
     End Sub
 
-    ' Job 11: the wheel zooms the time axis; a drag on the lower left border moves the scale's bottom.
+    ' The wheel zooms the time axis; a drag on the lower left border moves the scale's bottom.
     <Fact>
     Public Sub WheelAndDragChangeTheScales()
         UI.Run(Sub()
@@ -293,7 +293,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 12: closing during a test asks first; then the abort is logged, the buffer and the INI saved
+    ' Closing during a test asks first; then the abort is logged, the buffer and the INI saved
     ' and the slots reset.
     <Fact>
     Public Sub CloseDuringTestAsksThenCleansUp()
@@ -317,7 +317,7 @@ Public Class MeterTests
                End Sub)
     End Sub
 
-    ' Job 13: a Pribevel_*.exe under the program's folder is started with it.
+    ' A Pribevel_*.exe under the program's folder is started with it.
     <Fact>
     Public Sub CompanionProgramsAreStarted()
         Dim folder As String = IO.Path.Combine(Application.StartupPath, "companions")
