@@ -263,45 +263,45 @@ Public Class GraphPaper
         gr.DrawLine(Pen_CenterDivision, xCenterOffset - 1, 18, xCenterOffset - 1, CSng(hpix - BorderDown))
 
         ' Draw horizontal Grid scale and legend
-        Dim deltaLog As Single = CSng(10 ^ Math.Floor(Math.Log10(ScaleMin)))
-        Do While deltaLog <= ScaleMax
+        Dim decade As Single = CSng(10 ^ Math.Floor(Math.Log10(ScaleMin)))
+        Do While decade <= ScaleMax
             For i As Single = 1 To 9 Step 0.5
                 ' Rounding to 3 decimals keeps labels such as 0.001 free of float residue.
-                Dim V_a As Single = CSng(Math.Round(1000.0 * deltaLog * i) / 1000.0)
-                Dim Y_a As Single = ValueToLogY(V_a)
-                If Y_a <= hpix - BorderDown Then
+                Dim gridValue As Single = CSng(Math.Round(1000.0 * decade * i) / 1000.0)
+                Dim gridY As Single = ValueToLogY(gridValue)
+                If gridY <= hpix - BorderDown Then
 
                     ' And binds tighter than Or. The decade start is always labeled, 2 and 5 are
                     ' labeled when ScaleMax/ScaleMin < 5 * hpix, and every half step is labeled
                     ' below 0.02 * hpix. With hpix 400, that means below 2000 and below 8.
                     If i = 1 Or ScaleMax / ScaleMin < hpix * 5 And (i = 2 Or i = 5) Or ScaleMax / ScaleMin < hpix * 0.02 Then
 
-                        gr.DrawLine(Pen_Scale1, BorderLeft, Y_a, wpix + 1, Y_a)
-                        Dim sV_a As String
-                        If V_a > 999999 Then
-                            sV_a = (V_a / 1000000).ToString("0") & "M"
-                        ElseIf V_a > 999 Then
-                            sV_a = (V_a / 1000).ToString("0") & "k"
+                        gr.DrawLine(Pen_Scale1, BorderLeft, gridY, wpix + 1, gridY)
+                        Dim gridLabel As String
+                        If gridValue > 999999 Then
+                            gridLabel = (gridValue / 1000000).ToString("0") & "M"
+                        ElseIf gridValue > 999 Then
+                            gridLabel = (gridValue / 1000).ToString("0") & "k"
                         Else
-                            sV_a = V_a.ToString(GCI)
+                            gridLabel = gridValue.ToString(GCI)
                         End If
-                        If Y_a > BorderUp + 5 Then
-                            Dim w_A As Single = gr.MeasureString(sV_a, Font_Scale).Width
-                            gr.DrawString(sV_a, Font_Scale, Brushes.Black, BorderLeft - 2 - w_A, Y_a - 8)
+                        If gridY > BorderUp + 5 Then
+                            Dim labelWidth As Single = gr.MeasureString(gridLabel, Font_Scale).Width
+                            gr.DrawString(gridLabel, Font_Scale, Brushes.Black, BorderLeft - 2 - labelWidth, gridY - 8)
                         End If
                     ElseIf i Mod 5 = 0 Then
                         ' 5-15-45 subdivision
-                        gr.DrawLine(Pen_Scale2, BorderLeft, Y_a, wpix + 1, Y_a)
+                        gr.DrawLine(Pen_Scale2, BorderLeft, gridY, wpix + 1, gridY)
                     ElseIf CInt(i) = i Then
                         ' simple subdivision
-                        gr.DrawLine(Pen_Scale3, BorderLeft, Y_a, wpix + 1, Y_a)
+                        gr.DrawLine(Pen_Scale3, BorderLeft, gridY, wpix + 1, gridY)
                     End If
                 End If
 
                 ' Stops the decade after the first mark at or above ScaleMax.
-                If V_a >= ScaleMax Then Exit For
+                If gridValue >= ScaleMax Then Exit For
             Next
-            deltaLog *= 10
+            decade *= 10
         Loop
 
         ' Draw the left border line
@@ -332,17 +332,17 @@ Public Class GraphPaper
             ' index check.
             If index > DataArray1.GetNumEntries - 1 Then index = DataArray1.GetNumEntries - 1
 
-            Dim vo As DataArray.DataSample = DataArray1.GetElement(index)
-            Dim V1 As Single = vo.V1
-            Dim V2 As Single = vo.V2
-            Dim V3 As Single = vo.V3
+            Dim columnSample As DataArray.DataSample = DataArray1.GetElement(index)
+            Dim V1 As Single = columnSample.V1
+            Dim V2 As Single = columnSample.V2
+            Dim V3 As Single = columnSample.V3
 
             ' Only replaces the center sample when the one from the initial index has an unset
             ' time.
             If x >= xCenter AndAlso sample.Time = Nothing Then sample = DataArray1.GetElement(index)
 
             ' Text time
-            Dim yb As Single = hpix - BorderDown + 4
+            Dim timeLabelsY As Single = hpix - BorderDown + 4
 
             ' dtprev starts at DateTime.MinValue, so the first column draws no time marks or gaps.
             If dtprev > Nothing Then
@@ -351,35 +351,35 @@ Public Class GraphPaper
                 ' to 20 it shows minutes (ten-second lines below 10). At 0.7 or less it shows
                 ' seconds.
                 If ScaleHorizontal > 20 Then
-                    If vo.Time.Hour <> dtprev.Hour Then
+                    If columnSample.Time.Hour <> dtprev.Hour Then
                         gr.DrawLine(Pen_Hours, x, BorderUp, x, hpix - BorderDown)
                         If ScaleHorizontal > 1000 Then
-                            gr.DrawString(vo.Time.Hour.ToString, Font_Scale, Brush_Text, x - 9, yb)
+                            gr.DrawString(columnSample.Time.Hour.ToString, Font_Scale, Brush_Text, x - 9, timeLabelsY)
                         Else
-                            gr.DrawString(vo.Time.Hour.ToString & "h", Font_Scale, Brush_Text, x - 9, yb)
+                            gr.DrawString(columnSample.Time.Hour.ToString & "h", Font_Scale, Brush_Text, x - 9, timeLabelsY)
                         End If
                     End If
-                    If vo.Time.Minute \ 10 <> dtprev.Minute \ 10 And ScaleHorizontal < 300 Then
+                    If columnSample.Time.Minute \ 10 <> dtprev.Minute \ 10 And ScaleHorizontal < 300 Then
                         gr.DrawLine(Pen_Minutes, x, BorderUp, x, hpix - BorderDown)
                     End If
                 Else
                     If ScaleHorizontal > 0.7 Then
-                        If vo.Time.Minute <> dtprev.Minute Then
+                        If columnSample.Time.Minute <> dtprev.Minute Then
                             gr.DrawLine(Pen_Minutes, x, BorderUp, x, hpix - BorderDown)
-                            gr.DrawString(vo.Time.Minute.ToString & "m", Font_Scale, Brush_Text, x - 8, yb)
+                            gr.DrawString(columnSample.Time.Minute.ToString & "m", Font_Scale, Brush_Text, x - 8, timeLabelsY)
                         End If
-                        If vo.Time.Second \ 10 <> dtprev.Second \ 10 And ScaleHorizontal < 10 Then
+                        If columnSample.Time.Second \ 10 <> dtprev.Second \ 10 And ScaleHorizontal < 10 Then
                             gr.DrawLine(Pen_Seconds, x, BorderUp, x, hpix - BorderDown)
                         End If
                     Else
-                        If vo.Time.Second <> dtprev.Second Then
+                        If columnSample.Time.Second <> dtprev.Second Then
                             gr.DrawLine(Pen_Seconds, x, BorderUp, x, hpix - BorderDown)
-                            gr.DrawString(vo.Time.Second.ToString.PadLeft(2), Font_Scale, Brush_Text, x - 8, yb)
+                            gr.DrawString(columnSample.Time.Second.ToString.PadLeft(2), Font_Scale, Brush_Text, x - 8, timeLabelsY)
                         End If
                     End If
                 End If
                 ' Time gaps
-                Dim span As TimeSpan = vo.Time.Subtract(dtprev)
+                Dim span As TimeSpan = columnSample.Time.Subtract(dtprev)
                 ' Abs flags backward time jumps as well as forward ones.
                 If Math.Abs(span.TotalSeconds) > MaxPrevious_s Then
                     gr.DrawLine(Pen_TimeGap, x, BorderUp, x, hpix - BorderDown)
@@ -391,7 +391,7 @@ Public Class GraphPaper
                     gr.ResetTransform()
                 End If
             End If
-            dtprev = vo.Time
+            dtprev = columnSample.Time
 
 
             ' This check runs after dtprev is updated, so repeated-sample columns still advance
@@ -403,20 +403,20 @@ Public Class GraphPaper
             If V1 = NO_DATA Or V2 = NO_DATA Or V3 = NO_DATA Then Continue For
 
             ' Y<-->V
-            Dim y11 As Single = ValueToLogY(V1)
-            Dim y22 As Single = ValueToLogY(V2)
-            Dim y33 As Single = ValueToLogY(V3)
+            Dim y1 As Single = ValueToLogY(V1)
+            Dim y2 As Single = ValueToLogY(V2)
+            Dim y3 As Single = ValueToLogY(V3)
 
             ' No line from an invalid point
             If Xprev >= 0 Then
-                gr.DrawLine(Pen_Trace1, Xprev, Y1Prev, x, y11)
-                gr.DrawLine(Pen_Trace2, Xprev, Y2Prev, x, y22)
-                gr.DrawLine(Pen_Trace3, Xprev, Y3Prev, x, y33)
+                gr.DrawLine(Pen_Trace1, Xprev, Y1Prev, x, y1)
+                gr.DrawLine(Pen_Trace2, Xprev, Y2Prev, x, y2)
+                gr.DrawLine(Pen_Trace3, Xprev, Y3Prev, x, y3)
             End If
             Xprev = x
-            Y1Prev = y11
-            Y2Prev = y22
-            Y3Prev = y33
+            Y1Prev = y1
+            Y2Prev = y2
+            Y3Prev = y3
 
         Next
         ' ----------------------------------------------------- end loop ---------
